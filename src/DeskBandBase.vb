@@ -26,9 +26,9 @@ Partial Public Class DeskBandBase
 	Private idValue As Integer
 	Private viewModeValue As DeskBandInfoViewMode
 
-	Private Shared ReadOnly GuidOfIWebBrowser As Guid
+	Private Shared ReadOnly GuidOfIWebBrowser As Guid = New Guid( "0002DF05-0000-0000-C000-000000000046" )
 
-	Private Shared ReadOnly GuidOfIUnknown As Guid
+	Private Shared ReadOnly GuidOfIUnknown As Guid = New Guid( "00000000-0000-0000-C000-000000000046" )
 
 	Private explorerValue As SHDocVw.WebBrowser
 
@@ -150,7 +150,7 @@ Partial Public Class DeskBandBase
 		End If
 	End Sub
 
-	Public Sub GetWindow( ByRef phwnd As IntPtr ) Implements IDeskBand.GetWindow
+	Public Sub GetWindow( ByRef phwnd As IntPtr ) Implements IDeskBand.GetWindow, IDockingWindow.GetWindow, IOleWindow.GetWindow
 		' The host parents and sizes this window, so accessing Handle here creates it if it
 		' does not exist yet.
 		phwnd = Me.Handle
