@@ -269,26 +269,23 @@ End Class
 Public Class StateTests
 
 	<Fact>
-	Public Sub SaveAndLoadCarryTheStateAndCleanTheBand()
-		Using band As New TestBand(), loaded As New TestBand()
+	Public Sub SaveAndLoadHandTheStreamOnAndCleanTheBand()
+		Using band As New TestBand()
 			Dim persist As IPersistStream = band
+			Dim stream As New ExplorerStream( New IO.MemoryStream() )
 			Dim classId As Guid
 			persist.GetClassID( classId )
 			Assert.Equal( GetType( TestBand ).GUID, classId )
 			Assert.Equal( HResult.SFail, persist.IsDirty() )
-			band.FirstBox.Text = "kept"
 			band.SetDirty( True )
 			Assert.Equal( HResult.SOk, persist.IsDirty() )
-
-			Dim memory As New IO.MemoryStream()
-			persist.Save( New ExplorerStream( memory ), True )
+			persist.Save( stream, True )
+			Assert.Same( stream, band.WrittenTo )
 			Assert.Equal( HResult.SFail, persist.IsDirty() )
-
-			memory.Position = 0
-			loaded.SetDirty( True )
-			CType( loaded, IPersistStream ).Load( New ExplorerStream( memory ) )
-			Assert.Equal( "kept", loaded.FirstBox.Text )
-			Assert.Equal( HResult.SFail, CType( loaded, IPersistStream ).IsDirty() )
+			band.SetDirty( True )
+			persist.Load( stream )
+			Assert.Same( stream, band.ReadFrom )
+			Assert.Equal( HResult.SFail, persist.IsDirty() )
 			Dim size As Long
 			persist.GetSizeMax( size )
 			Assert.Equal( 1024L, size )

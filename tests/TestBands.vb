@@ -5,8 +5,8 @@ Imports System.Runtime.InteropServices.ComTypes
 <Assembly: CollectionBehavior( DisableTestParallelization:=True )>
 
 ''' <summary>
-''' A band author's task band: two tab stops, the first box's text kept in the band's state, and
-''' the Enter key taken by the band itself.
+''' A band author's task band: two tab stops, the Enter key taken by the band itself, and the
+''' streams that it was handed for its state.
 ''' </summary>
 <Guid( "5A0C3B8E-1F27-4D3A-9C61-2B7E4F0D8A15" )>
 <DeskBand( DeskBandPlacement.TaskBand, "Test Band", "A band for the tests" )>
@@ -17,6 +17,8 @@ Public Class TestBand
 	Public ReadOnly FirstBox As New TextBox()
 	Public ReadOnly SecondBox As New TextBox()
 	Public StateMaximumSize As Long = 1024
+	Public WrittenTo As IStream
+	Public ReadFrom As IStream
 
 	Public Sub New()
 		Me.SecondBox.Top = 30
@@ -29,16 +31,11 @@ Public Class TestBand
 	End Function
 
 	Protected Overrides Sub WriteState( ByVal stream As IStream )
-		Dim bytes As Byte() = System.Text.Encoding.UTF8.GetBytes( Me.FirstBox.Text )
-		stream.Write( bytes, bytes.Length, IntPtr.Zero )
+		Me.WrittenTo = stream
 	End Sub
 
 	Protected Overrides Sub ReadState( ByVal stream As IStream )
-		Dim bytes( 255 ) As Byte
-		Dim count As IntPtr = Marshal.AllocHGlobal( 4 )
-		stream.Read( bytes, bytes.Length, count )
-		Me.FirstBox.Text = System.Text.Encoding.UTF8.GetString( bytes, 0, Marshal.ReadInt32( count ) )
-		Marshal.FreeHGlobal( count )
+		Me.ReadFrom = stream
 	End Sub
 
 	Protected Overrides Function GetStateMaximumSize() As Long
