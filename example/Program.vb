@@ -17,35 +17,37 @@ Public Module Program
 		Regasm.Register( GetType( SampleBand ) )
 
 		Dim band As New SampleBand()
+		Dim deskBand As IDeskBand = band
+		Dim persist As IPersistStream = band
 		CType( band, IObjectWithSite ).SetSite( New ExplorerBandSite() )
 		If IO.File.Exists( Program.StatePath ) Then
 			Using file As IO.Stream = IO.File.OpenRead( Program.StatePath )
-				CType( band, IPersistStream ).Load( New ExplorerStream( file ) )
+				persist.Load( New ExplorerStream( file ) )
 			End Using
 		End If
 
 		Dim info As New DeskBandInfo() With {
 			.dwMask = DeskBandInfoMask.Sizes Or DeskBandInfoMask.Title Or DeskBandInfoMask.Mode Or DeskBandInfoMask.BackgroundColor
 		}
-		CType( band, IDeskBand ).GetBandInfo( 0, 0, info )
+		deskBand.GetBandInfo( 0, 0, info )
 		Console.WriteLine( "Title ""{0}"", minimum {1}, maximum {2}, integral {3}, actual {4}, mode {5}, mask {6}, background {7:X6}",
 			info.wszTitle, info.ptMinSize, info.ptMaxSize, info.ptIntegral, info.ptActual, info.dwModeFlags, info.dwMask, info.crBkgnd )
 
 		Dim handle As IntPtr
-		CType( band, IDeskBand ).GetWindow( handle )
+		deskBand.GetWindow( handle )
 		Using taskbar As New Form() With { .Text = info.wszTitle, .ClientSize = info.ptMinSize }
 			' The taskbar sizes the band's window to its own.
 			Dim window As Control = Control.FromHandle( handle )
 			window.Dock = DockStyle.Fill
 			taskbar.Controls.Add( window )
-			CType( band, IDeskBand ).ShowDW( True )
+			deskBand.ShowDW( True )
 			taskbar.ShowDialog()
-			If CType( band, IPersistStream ).IsDirty() = HResult.SOk Then
+			If persist.IsDirty() = HResult.SOk Then
 				Using file As IO.Stream = IO.File.Create( Program.StatePath )
-					CType( band, IPersistStream ).Save( New ExplorerStream( file ), True )
+					persist.Save( New ExplorerStream( file ), True )
 				End Using
 			End If
-			CType( band, IDeskBand ).CloseDW( 0 )
+			deskBand.CloseDW( 0 )
 		End Using
 	End Sub
 
