@@ -132,7 +132,7 @@ Partial Public Class DeskBandBase
 		'	テーマ・チラツク問題を回避するため
 		'	透過指定がある時は  指定を外しておく。
 		If ( pdbi.dwMask And DeskBandInfoMask.BackgroundColor ) <> 0 Then
-			If ( pdbi.dwModeFlags And DeskBandInfoMode.Normal ) <> 0 OrElse
+			If ( pdbi.dwModeFlags And DeskBandInfoMode.AllowTransparency ) <> 0 OrElse
 				Me.BackColor = Color.Transparent Then
 				' Clearing this mask bit makes the host ignore crBkgnd. This test reads
 				' dwModeFlags, so the Mode block above must run first. If the Mode bit was not
@@ -587,20 +587,24 @@ Partial Public Class DeskBandBase
 				Case DeskBandPlacement.TaskBand
 					' Each placement adds the component category subkey that the shell uses to
 					' list the band.
-					registryKeyCategory.CreateSubKey( "{00021492-0000-0000-C000-000000000046}" )
+					registryKeyCategory.CreateSubKey( "{00021492-0000-0000-C000-000000000046}" ).Close()
 				Case DeskBandPlacement.VerticalExplorerBar
-					registryKeyCategory.CreateSubKey( "{00021493-0000-0000-C000-000000000046}" )
+					registryKeyCategory.CreateSubKey( "{00021493-0000-0000-C000-000000000046}" ).Close()
 				Case DeskBandPlacement.HorizontalExplorerBar
-					registryKeyCategory.CreateSubKey( "{00021494-0000-0000-C000-000000000046}" )
+					registryKeyCategory.CreateSubKey( "{00021494-0000-0000-C000-000000000046}" ).Close()
 				Case DeskBandPlacement.ExplorerToolBar
 					' Toolbars are listed as a value under this key, named by the CLSID in
 					' braces.
-					Registry.LocalMachine.CreateSubKey(
+					Using registryKeyToolbar As RegistryKey = Registry.LocalMachine.CreateSubKey(
 							"SOFTWARE\Microsoft\Internet Explorer\Toolbar"
-					).SetValue(
-						registeredType.GUID.ToString( "B" ), bandAttribute.MenuText
 					)
+						registryKeyToolbar.SetValue(
+							registeredType.GUID.ToString( "B" ), bandAttribute.MenuText
+						)
+					End Using
 			End Select
+			registryKeyCategory.Close()
+			registryKeyClass.Close()
 
 		End If
 	End Sub

@@ -88,7 +88,6 @@ Public Class BandInfoTests
 			.MaximumSize = New Size( 300, 40 ),
 			.IntegralSize = New Size( 1, 2 ),
 			.ActualSize = New Size( 150, 24 ),
-			.Mode = DeskBandInfoMode.AllowTransparency,
 			.BackColor = Color.FromArgb( &H10, &H20, &H30 )
 		}
 	End Function
@@ -110,7 +109,7 @@ Public Class BandInfoTests
 			Assert.Equal( New Size( -1, 40 ), info.ptMaxSize )
 			Assert.Equal( New Size( -1, 2 ), info.ptIntegral )
 			Assert.Equal( New Size( 150, 24 ), info.ptActual )
-			Assert.Equal( DeskBandInfoMode.AllowTransparency, info.dwModeFlags )
+			Assert.Equal( DeskBandInfoMode.Normal, info.dwModeFlags )
 			Assert.Equal( BandInfoTests.AllMasks, info.dwMask )
 			Assert.Equal( &H302010, info.crBkgnd )
 		End Using
