@@ -275,7 +275,7 @@ Partial Public Class DeskBandBase
 	''' そのため、オブジェクトはそれ自体がメモリー上に保存している すべてのプロパティ・データを保存できます。
 	''' </summary>
 	''' <param name="pStm">			オブジェクトを保存する先の IStream インターフェイス・ポインタへのポインタを指定する。</param>
-	''' <param name="fClearDiry">	最後の保存したものから更新があったかどうかを示す値。	
+	''' <param name="fClearDirty">	最後の保存したものから更新があったかどうかを示す値。	
 	'''								更新あり: FALSE; 更新なし: TRUE。</param>
 	''' <remarks>
 	'''	<para>
@@ -284,11 +284,11 @@ Partial Public Class DeskBandBase
 	''' </pre>
 	'''	</para>
 	'''</remarks>
-	Public Overloads Sub Save( ByVal pStm As System.Runtime.InteropServices.ComTypes.IStream, ByVal fClearDiry As Boolean ) Implements IPersistStream.Save
+	Public Overloads Sub Save( ByVal pStm As System.Runtime.InteropServices.ComTypes.IStream, ByVal fClearDirty As Boolean ) Implements IPersistStream.Save
 		Me.WriteState( pStm )
 		' Dirty is cleared only when the caller asks for it, so a plain copy-save keeps the
 		' pending-change flag.
-		If fClearDiry Then
+		If fClearDirty Then
 			Me.SetDirty( False )
 		End If
 	End Sub
