@@ -246,7 +246,7 @@ Partial Public Class DeskBandBase
 		If Me.isDirtyValue Then
 			Return HResult.SOk
 		Else
-			Return HResult.SFail
+			Return HResult.SFalse
 		End If
 	End Function
 	''' <summary>
@@ -303,7 +303,7 @@ Partial Public Class DeskBandBase
 		If Me.ContainsFocus Then
 			Return HResult.SOk
 		Else
-			Return HResult.SFail
+			Return HResult.SFalse
 		End If
 	End Function
 
@@ -334,7 +334,7 @@ Partial Public Class DeskBandBase
 		End If
 
 		'	このメソッドで処理を行うので、Explorer には 処理していない旨を通知。
-		Return HResult.SFail
+		Return HResult.SFalse
 	End Function
 
 	''' <summary>

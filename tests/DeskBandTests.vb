@@ -231,7 +231,7 @@ Public Class WindowTests
 			input.UIActivateIO( True, New Message() )
 			Assert.Equal( HResult.SOk, input.HasFocusIO() )
 			taskbar.Controls( 0 ).Focus()
-			Assert.Equal( HResult.SFail, input.HasFocusIO() )
+			Assert.Equal( HResult.SFalse, input.HasFocusIO() )
 			Assert.Equal( { True, False }, site.FocusChanges )
 		End Using
 	End Sub
@@ -244,7 +244,7 @@ Public Class WindowTests
 			band.ActiveControl = band.FirstBox
 			Assert.Equal( HResult.SOk, input.TranslateAcceleratorIO( tab ) )
 			Assert.Same( band.SecondBox, band.ActiveControl )
-			Assert.Equal( HResult.SFail, input.TranslateAcceleratorIO( tab ) )
+			Assert.Equal( HResult.SFalse, input.TranslateAcceleratorIO( tab ) )
 			Assert.Same( band.SecondBox, band.ActiveControl )
 		End Using
 	End Sub
@@ -254,8 +254,8 @@ Public Class WindowTests
 		Using band As New TestBand(), taskbar As Form = WindowTests.Host( band )
 			Dim input As IInputObject = band
 			Assert.Equal( HResult.SOk, input.TranslateAcceleratorIO( New Message() With { .message = &H100, .wParam = New IntPtr( Keys.Enter ) } ) )
-			Assert.Equal( HResult.SFail, input.TranslateAcceleratorIO( New Message() With { .message = &H101, .wParam = New IntPtr( Keys.Enter ) } ) )
-			Assert.Equal( HResult.SFail, input.TranslateAcceleratorIO( New Message() With { .message = &H100, .wParam = New IntPtr( Keys.A ) } ) )
+			Assert.Equal( HResult.SFalse, input.TranslateAcceleratorIO( New Message() With { .message = &H101, .wParam = New IntPtr( Keys.Enter ) } ) )
+			Assert.Equal( HResult.SFalse, input.TranslateAcceleratorIO( New Message() With { .message = &H100, .wParam = New IntPtr( Keys.A ) } ) )
 		End Using
 	End Sub
 
@@ -275,16 +275,16 @@ Public Class StateTests
 			Dim classId As Guid
 			persist.GetClassID( classId )
 			Assert.Equal( GetType( TestBand ).GUID, classId )
-			Assert.Equal( HResult.SFail, persist.IsDirty() )
+			Assert.Equal( HResult.SFalse, persist.IsDirty() )
 			band.SetDirty( True )
 			Assert.Equal( HResult.SOk, persist.IsDirty() )
 			persist.Save( stream, True )
 			Assert.Same( stream, band.WrittenTo )
-			Assert.Equal( HResult.SFail, persist.IsDirty() )
+			Assert.Equal( HResult.SFalse, persist.IsDirty() )
 			band.SetDirty( True )
 			persist.Load( stream )
 			Assert.Same( stream, band.ReadFrom )
-			Assert.Equal( HResult.SFail, persist.IsDirty() )
+			Assert.Equal( HResult.SFalse, persist.IsDirty() )
 			Dim size As Long
 			persist.GetSizeMax( size )
 			Assert.Equal( 1024L, size )
