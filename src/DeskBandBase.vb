@@ -323,11 +323,11 @@ Partial Public Class DeskBandBase
 				' Moves forward, or backward when Shift is held, over tab stops, including
 				' nested controls, without wrapping. At the last control this returns False,
 				' and the key goes back to the host.
-				If CBool( Me.SelectNextControl(
+				If Me.SelectNextControl(
 						Me.ActiveControl,
 						Not CBool( Control.ModifierKeys And Keys.Shift ),
 						True, True, False
-				) ) Then
+				) Then
 					Return HResult.SOk
 				End If
 			End If
@@ -537,7 +537,7 @@ Partial Public Class DeskBandBase
 						DirectCast( System.Attribute.GetCustomAttribute( Me.GetType(), GetType( GuidAttribute ) ),
 							GuidAttribute
 				)
-				Me.classIdValue = New Nullable( Of Guid )( New Guid( idAttribute.Value ) )
+				Me.classIdValue = New Guid( idAttribute.Value )
 			End If
 			Return Me.classIdValue
 		End Get
